@@ -12,7 +12,7 @@ Namespace System.Management
     End Class
 
     Public Class ObjectQuery
-        Public ReadOnly QueryString As String
+        Friend ReadOnly QueryString As String
 
         Public Sub New(query As String)
             QueryString = query
