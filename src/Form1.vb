@@ -14,6 +14,7 @@ Public Class Form1
             ' Converts kelvins to whole degrees: 318 gives 44.85, stored as 45. Only the last
             ' zone's reading is kept.
             Celsius = Val(managementObject("Temperature")) - 273.15
+            managementObject.Dispose()
         Next
         ' Redraws only on change; with no zones Celsius stays 0 and nothing is drawn.
         If Celsius <> OldCelsius Then
@@ -82,8 +83,9 @@ Public Class Form1
         Me.Close()
     End Sub
 
-    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
-        ' Zeroing OldCelsius makes this tick repaint at the new size unless the reading is 0.
+    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged, Me.Paint
+        ' Zeroing OldCelsius makes this tick draw again, at the new size or over what the repaint
+        ' erased, unless the reading is 0.
         OldCelsius = 0
         Timer1_Tick(sender, e)
     End Sub

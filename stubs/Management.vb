@@ -20,6 +20,8 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObject
+        Implements IDisposable
+
         Private ReadOnly Properties As New Dictionary(Of String, Object)
 
         Default Public ReadOnly Property Item(name As String) As Object
@@ -30,6 +32,9 @@ Namespace System.Management
 
         Friend Sub New(temperature As UInt32)
             Properties("Temperature") = temperature
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

@@ -98,6 +98,15 @@ Public Class Form1Tests
             Assert.Equal(band.Item3, Part("Label1").BackColor)
             Assert.Equal(band.Item3, Part("Label2").BackColor)
         Next
+
+        ' A repaint, as when the window is uncovered, draws the thermometer again.
+        Window.Refresh()
+        Using shot As New Bitmap(1, 1)
+            Using screenshot As Graphics = Graphics.FromImage(shot)
+                screenshot.CopyFromScreen(Window.PointToScreen(New Point(10, 75)), Point.Empty, shot.Size)
+            End Using
+            Assert.Equal(Color.Crimson.ToArgb(), shot.GetPixel(0, 0).ToArgb())
+        End Using
     End Sub
 
     <Fact>
