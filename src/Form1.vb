@@ -19,28 +19,28 @@ Public Class Form1
         ' Redraws only on change; with no zones Celsius stays 0 and nothing is drawn.
         If Celsius <> OldCelsius Then
             OldCelsius = Celsius
-            Dim Color1 As Brush
-            Dim Color2 As Color
+            Dim BandBrush As Brush
+            Dim BandColor As Color
             ' Below 60 green, 60 to 69 orange, 70 and up red.
             Select Case Celsius
                 Case < 60
-                    Color1 = Brushes.MediumSpringGreen
-                    Color2 = Color.MediumSpringGreen
+                    BandBrush = Brushes.MediumSpringGreen
+                    BandColor = Color.MediumSpringGreen
                 Case < 70
-                    Color1 = Brushes.DarkOrange
-                    Color2 = Color.DarkOrange
+                    BandBrush = Brushes.DarkOrange
+                    BandColor = Color.DarkOrange
                 Case Else
-                    Color1 = Brushes.Crimson
-                    Color2 = Color.Crimson
+                    BandBrush = Brushes.Crimson
+                    BandColor = Color.Crimson
             End Select
             Using gx As Graphics = CreateGraphics()
                 gx.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 ' At 70x100: bulb 0,50,70,50; tube 20,0,30,55, overlapping it by 5 px.
-                gx.FillEllipse(Color1, 0, Me.Height - 50, Me.Width, 50)
-                gx.FillRectangle(Color1, 20, 0, Width - 40, (Me.Height - 50) + 5)
+                gx.FillEllipse(BandBrush, 0, Me.Height - 50, Me.Width, 50)
+                gx.FillRectangle(BandBrush, 20, 0, Width - 40, (Me.Height - 50) + 5)
             End Using
-            Label1.BackColor = Color2
-            Label2.BackColor = Color2
+            Label1.BackColor = BandColor
+            Label2.BackColor = BandColor
             Label1.Text = Celsius.ToString + "°"
         End If
         searcher.Dispose()
