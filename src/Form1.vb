@@ -83,7 +83,7 @@ Public Class Form1
         Me.Close()
     End Sub
 
-    Private Sub Form1_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged, Me.Paint
+    Private Sub Form1_Redraw(sender As Object, e As EventArgs) Handles Me.SizeChanged, Me.Paint
         ' Zeroing OldCelsius makes this tick draw again, at the new size or over what the repaint
         ' erased, unless the reading is 0.
         OldCelsius = 0
