@@ -53,9 +53,9 @@ Public Class Form1
         Me.Height = 100
         Me.Location = New Point(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - Me.Width, 0)
         ' Centres the reading on the bulb, 25 px above the bottom.
-        Label1.Location = New Point((Me.Width - Label1.Width) / 2, Me.Height - 25 - Label1.Height / 2) 'Celsuis
+        Label1.Location = New Point((Me.Width - Label1.Width) / 2, Me.Height - 25 - Label1.Height / 2) 'Celsius
         Label2.Location = New Point((Me.Width - Label2.Width) / 2, 5) 'CPU
-        Label3.Location = New Point(Me.Width - Label3.Width, 0) '~Close button
+        Label3.Location = New Point(Me.Width - Label3.Width, 0) 'Close button
         Timer1.Start()
 
     End Sub
